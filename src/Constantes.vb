@@ -64,7 +64,14 @@ Module Constantes
     End Enum
 
 #Region "CONSTANTES GLOBALES"
-    Public Const _str_Conexion As String = "Data Source=dbserver.example;Initial Catalog=QVTA_FV;User ID=<user>;Password=<password>"
+    ''' <summary>
+    ''' The connection string named QVTA_FV in Web.config (connectionStrings).
+    ''' </summary>
+    Public ReadOnly Property _str_Conexion As String
+        Get
+            Return ConfigurationManager.ConnectionStrings("QVTA_FV").ConnectionString
+        End Get
+    End Property
 #End Region
 
 #Region "MODAL ERRORES"

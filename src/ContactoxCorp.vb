@@ -157,7 +157,7 @@ Public Class ContactoxCorp
                 .CommandType = CommandType.StoredProcedure
                 .Parameters.AddWithValue("ACCION", intAccion)
                 .Parameters.AddWithValue("IDEMPRESA", idEmpresa)
-                .Connection = New SqlConnection("Data Source=db01.example;Initial Catalog=QVTA_FV;User ID=<user>;Password=<password>")
+                .Connection = New SqlConnection(_str_Conexion)
                 .Connection.Open()
             End With
 

@@ -236,7 +236,7 @@ Public Class Cotizacion
         Try
             With dc
                 .CommandType = CommandType.StoredProcedure
-                .Connection = New SqlConnection("Data Source=dbserver.example;Initial Catalog=QVTA_FV;User ID=<db_user>;Password=<db_password>")
+                .Connection = New SqlConnection(_str_Conexion)
                 ' Names must match the procedure's parameters exactly as spelled, @POC_COMISION
                 ' included. SqlClient does not send a parameter whose String argument is left as
                 ' Nothing, so the procedure's default applies or the call fails and -1 is

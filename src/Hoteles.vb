@@ -354,7 +354,7 @@ Public Class Hoteles
             cmd.Parameters.AddWithValue("BIT_NACIONAL", bitNacional)
             cmd.Parameters.AddWithValue("BIT_INTERNACIONAL", bitInternacional)
 
-            cmd.Connection = New SqlConnection("Data Source=dbserver.example;Initial Catalog=QVTA_FV;User ID=<user>;Password=<password>")
+            cmd.Connection = New SqlConnection(_str_Conexion)
 
             cmd.Connection.Open()
 
@@ -430,7 +430,7 @@ Public Class Hoteles
             cmd.Parameters.AddWithValue("BIT_NACIONAL", bitNacional)
             cmd.Parameters.AddWithValue("BIT_INTERNACIONAL", bitInternacional)
 
-            cmd.Connection = New SqlConnection("Data Source=dbserver.example;Initial Catalog=QVTA_FV;User ID=<user>;Password=<password>")
+            cmd.Connection = New SqlConnection(_str_Conexion)
 
             cmd.Connection.Open()
             cmd.ExecuteNonQuery()
@@ -476,7 +476,7 @@ Public Class Hoteles
             ' the procedure's own default for CIUDAD applies, if it has one.
             cmd.Parameters.AddWithValue("CIUDAD", strCiudad)
 
-            cmd.Connection = New SqlConnection("Data Source=dbserver.example;Initial Catalog=QVTA_FV;User ID=<user>;Password=<password>")
+            cmd.Connection = New SqlConnection(_str_Conexion)
 
             cmd.Connection.Open()
 
