@@ -18,7 +18,7 @@
                 <fieldset>
                     <legend>Solicitante</legend>
                     <label>Corporativa <asp:DropDownList ID="lstCorpID" runat="server" AutoPostBack="true" /></label>
-                    <label>Contacto <asp:DropDownList ID="lstContactoCorpID" runat="server" /></label>
+                    <label>Contacto <asp:DropDownList ID="lstContactoCorpID" runat="server" AutoPostBack="true" /></label>
                     <label>Cargo <input type="text" id="inpContCargoID" runat="server" readonly="readonly" /></label>
                     <label>Correo <input type="text" id="inpContCorreoID" runat="server" readonly="readonly" /></label>
                     <label>Teléfono <input type="text" id="inpContTelefID" runat="server" readonly="readonly" /></label>

@@ -94,7 +94,8 @@ Partial Public Class reg_solicitud1
                         inpContTelefID.Value = objLstContxCorp.Item(CInt(strIndex)).str_telefono_1.ToString
                 End Select
             Else
-                lstCorpID.Items.Insert(0, "Error al cargar los solicitantes…")
+                lstContactoCorpID.Items.Clear()
+                lstContactoCorpID.Items.Insert(0, "Error al cargar los solicitantes…")
             End If
         Else
             ' With no company chosen, "-" is inserted as the first contact entry.
@@ -148,6 +149,13 @@ Partial Public Class reg_solicitud1
     Private Sub lstCorpID_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lstCorpID.SelectedIndexChanged
         ListarContacto_Corporativa(2)
         Llenar_Pax()
+    End Sub
+
+    ''' <summary>
+    ''' Another contact of the same company refills its cargo, e-mail and phone.
+    ''' </summary>
+    Private Sub lstContactoCorpID_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lstContactoCorpID.SelectedIndexChanged
+        ListarContacto_Corporativa(3)
     End Sub
 
     ''' <summary>

@@ -36,7 +36,7 @@ Public Class solct_detalle
     '''''''''''''''''''''''''''''''''''''''''''''
     Public Sub FillAlerts(ByVal intTipoAlert As Integer, ByVal strMensaje As String, ByVal intTipoPP As Integer)
         'intTipoPP: 1->Inserta 2->Carga 3->Edita 4->btn EditarEstatus
-        If intTipoAlert = 4 Then 'Warning
+        If intTipoPP = 4 Then
             'Alert por cambiar el Estatus de la Solicitud
             Dim lt As New Literal
             lt.Text = objFuntions.Alerts(intTipoAlert, strMensaje)
@@ -73,8 +73,13 @@ Public Class solct_detalle
         dt = objRequest.Listar_Moneda(0)
         If dt IsNot Nothing Then
             If dt.Rows.Count > 0 Then
-
-
+                lstMonedaID.Items.Clear()
+                With lstMonedaID
+                    .DataSource = dt
+                    .DataValueField = "id"
+                    .DataTextField = "Nombre"
+                    .DataBind()
+                End With
             Else
                 lstMonedaID.Items.Insert(0, "N/A")
             End If
