@@ -1,17 +1,16 @@
-''' <summary>The messages that the tests' mail server (scripts/start.sh) has stored, oldest first.</summary>
+''' <summary>The messages that the tests' mail server (scripts/start.sh) stores, one file each.</summary>
 Public Module Correos
 
-    Public Function Leer() As List(Of String)
+    Public Function Archivos() As String()
         Dim buzon As String = ConfigurationManager.AppSettings("Buzon")
-        If Not IO.Directory.Exists(buzon) Then Return New List(Of String)
-        Return IO.Directory.GetFiles(buzon).OrderBy(Function(a) IO.File.GetLastWriteTimeUtc(a)).Select(Function(a) IO.File.ReadAllText(a)).ToList()
+        Return If(IO.Directory.Exists(buzon), IO.Directory.GetFiles(buzon), New String() {})
     End Function
 
-    ''' <summary>Waits up to 10 s for more than <paramref name="antes"/> messages.</summary>
-    Public Function Esperar(antes As Integer) As List(Of String)
+    ''' <summary>Waits up to 10 s for messages that were not among <paramref name="antes"/>; returns their text.</summary>
+    Public Function Nuevos(antes As String()) As List(Of String)
         For i As Integer = 1 To 100
-            Dim mensajes = Leer()
-            If mensajes.Count > antes Then Return mensajes
+            Dim recientes = Archivos().Except(antes).ToList()
+            If recientes.Count > 0 Then Return recientes.Select(Function(a) IO.File.ReadAllText(a)).ToList()
             Threading.Thread.Sleep(100)
         Next
         Throw New TimeoutException("No message reached the mail server.")

@@ -55,12 +55,12 @@ Public Class PaginasTests
         Assert.Contains("E-001", texto)
         Assert.Contains("Procesada", pagina.Opciones("lstEstatusID"))
 
-        Dim antes As Integer = Correos.Leer().Count
+        Dim antes As String() = Correos.Archivos()
         pagina = Sitio.Entrar().Abrir("Servicios/Boleteria/solct_detalle.aspx?id=2").PostBack("btnEditStatusID")
         Assert.Contains("<dd id=""lblEstatusID"">Procesada</dd>", pagina.Texto)
 
         ' J5: the notice reaches the mail server, with the user's e-mail in copy.
-        Dim correo As String = Correos.Esperar(antes).Last()
+        Dim correo As String = Correos.Nuevos(antes).Single()
         Assert.Contains("crivas@agencia.example", correo)
         Assert.Contains("aperez@petroandina.example", correo)
     End Sub
