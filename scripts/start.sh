@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Builds the site and the SQL Server stand-in, then brings up MariaDB (loading db/ when the
 # database is missing), the stand-in on 127.0.0.1:1433, the mail server on 127.0.0.1:2525 and the
-# site (fastcgi-mono-server4 behind nginx) on 127.0.0.1:8080.
+# site (fastcgi-mono-server4 behind nginx) on 127.0.0.1:8080. --db-nueva loads db/ afresh.
 set -euo pipefail
 root=$(cd "$(dirname "$0")/.." && pwd)
 run=/tmp/branenor
@@ -16,6 +16,7 @@ dotnet build "$root/src/BraneNor.vbproj" -nologo -v q
 dotnet build "$root/stubs/SqlServerStandIn/SqlServerStandIn.vbproj" -nologo -v q
 
 mariadb -e "SELECT 1" >/dev/null 2>&1 || service mariadb start
+[ "${1:-}" = "--db-nueva" ] && mariadb -e "DROP DATABASE IF EXISTS QVTA_FV"
 if [ -z "$(mariadb -N -e "SHOW DATABASES LIKE 'QVTA_FV'")" ]; then
   mariadb -e "CREATE DATABASE QVTA_FV CHARACTER SET utf8mb4;
     CREATE USER IF NOT EXISTS 'brane'@'localhost' IDENTIFIED BY 'brane';

@@ -1,3 +1,4 @@
+Imports System.Web.Http
 Imports System.Data.SqlClient
 
 ''' <summary>

@@ -1,3 +1,5 @@
+Imports System.Net.Mail
+Imports System.Web.Http
 Imports System.Data.SqlClient
 
 ''' <summary>
