@@ -18,6 +18,7 @@ Public Class PaginasTests
         Assert.EndsWith("/Account/login.aspx", New Sitio().Abrir("dashboard.aspx").Url.AbsolutePath)
 
         Dim texto As String = Sitio.Entrar().Texto
+        Assert.Contains("Ana Pérez", texto)
         Assert.Contains("Analista de Viajes", texto)
         Assert.Contains("CARACAS - SIMÓN BOLÍVAR (CCS) a MARACAIBO - LA CHINITA (MAR)<small>Petroandina</small>", texto)
         Assert.Matches("Fecha de vuelo</dt><dd>[^<]*, [^<]{3} 20, 2026</dd></dl><button class='btn-mini status'>Registrada</button>", texto)
