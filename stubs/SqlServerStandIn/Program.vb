@@ -3,12 +3,9 @@
 ' PRELOGIN, LOGIN7 and RPC (stored procedure) requests and runs the procedure of the same name in
 ' MariaDB (second argument: the MariaDB server part of a connection string). No TLS: PRELOGIN
 ' answers ENCRYPT_NOT_SUP. Byte layouts follow the MS-TDS specification.
-Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
-Imports System.Text
 Imports System.Threading
-Imports MySqlConnector
 
 Module Program
 

@@ -7,7 +7,7 @@ Imports MySqlConnector
 
 Public Class SesionTds
 
-    Const TIPO_SQLBATCH As Byte = &H1, TIPO_RPC As Byte = &H3, TIPO_RESPUESTA As Byte = &H4, TIPO_ATENCION As Byte = &H6
+    Const TIPO_RPC As Byte = &H3, TIPO_RESPUESTA As Byte = &H4, TIPO_ATENCION As Byte = &H6
     Const TIPO_LOGIN7 As Byte = &H10, TIPO_PRELOGIN As Byte = &H12
     Const INTN As Byte = &H26, BITN As Byte = &H68, FLTN As Byte = &H6D, DATETIMN As Byte = &H6F, NVARCHAR As Byte = &HE7
     Shared ReadOnly COLACION As Byte() = {&H9, &H4, &HD0, &H0, &H34}
