@@ -15,6 +15,11 @@ Public Class SesionTds
     ''' <summary>A parameter as SqlClient sent it: its TYPE_INFO is kept to answer an output value.</summary>
     Class Parametro
         Public Nombre As String, Estado As Byte, Tipo As Byte, Largo As Integer, Valor As Object
+
+        ''' <summary>Whether this is the procedure's parameter of that name ('@' aside, any case).</summary>
+        Public Function Es(nombreProcedimiento As String) As Boolean
+            Return String.Equals(Nombre.TrimStart("@"c), nombreProcedimiento, StringComparison.OrdinalIgnoreCase)
+        End Function
     End Class
 
     ReadOnly _cliente As TcpClient, _red As NetworkStream, _servidor As String
@@ -276,7 +281,7 @@ Public Class SesionTds
             End Using
         End Using
         For Each p As Parametro In enviados
-            If Not nombres.Exists(Function(n) String.Equals(n, p.Nombre.TrimStart("@"c), StringComparison.OrdinalIgnoreCase)) Then
+            If Not nombres.Exists(AddressOf p.Es) Then
                 Throw New ArgumentException(p.Nombre & " is not a parameter for procedure " & procedimiento & ".")
             End If
         Next
@@ -284,7 +289,7 @@ Public Class SesionTds
         Dim llamada As New MySqlCommand() With {.Connection = _db}, sql As New StringBuilder, args As New List(Of String), salidas As New List(Of String)
         For i As Integer = 0 To nombres.Count - 1
             Dim nombre As String = nombres(i)
-            Dim enviado As Parametro = enviados.Find(Function(p) String.Equals(p.Nombre.TrimStart("@"c), nombre, StringComparison.OrdinalIgnoreCase))
+            Dim enviado As Parametro = enviados.Find(Function(p) p.Es(nombre))
             llamada.Parameters.AddWithValue("@p" & i, If(enviado Is Nothing, DBNull.Value, enviado.Valor))
             If modos(i) = "IN" Then
                 args.Add("@p" & i)
@@ -308,7 +313,7 @@ Public Class SesionTds
                 For orden As Integer = 0 To enviados.Count - 1
                     Dim p As Parametro = enviados(orden)
                     If (p.Estado And &H1) = 0 Then Continue For
-                    Dim i As Integer = nombres.FindIndex(Function(n) String.Equals(n, p.Nombre.TrimStart("@"c), StringComparison.OrdinalIgnoreCase))
+                    Dim i As Integer = nombres.FindIndex(AddressOf p.Es)
                     Dim valor As Object = dr.GetValue(salidas.IndexOf("@o" & i))
                     w.Write(CByte(&HAC)) : w.Write(CUShort(orden)) : EscribirBVarchar(w, p.Nombre)
                     w.Write(CByte(1)) : w.Write(0) : w.Write(CUShort(1))
