@@ -6,10 +6,10 @@
 CREATE TABLE Corporativa (
   id_corporativa INT AUTO_INCREMENT PRIMARY KEY,
   Empresa VARCHAR(150), Razon_Social VARCHAR(150), TipoRif VARCHAR(2), Rif VARCHAR(20), Nit VARCHAR(20),
-  Direccion VARCHAR(250), id_region INT NOT NULL DEFAULT 1, Activo BOOLEAN NOT NULL DEFAULT 1,
+  Direccion VARCHAR(250), id_region INT DEFAULT 1, Activo BOOLEAN DEFAULT 1,
   GastoAdm DECIMAL(10,2), GastoAdm_Valor DECIMAL(12,2), Porcentaje DECIMAL(10,2), Comision_Valor DECIMAL(12,2),
   Valor DECIMAL(10,2), FeeQV_Valor DECIMAL(12,2),
-  Id_GastoAdm INT NOT NULL DEFAULT 0, Id_PorcComision INT NOT NULL DEFAULT 0, ID_FeeQv INT NOT NULL DEFAULT 0,
+  Id_GastoAdm INT, Id_PorcComision INT, ID_FeeQv INT,
   Logo VARCHAR(250)
 );
 

@@ -177,6 +177,7 @@ Public Class ContactoxCorp
             ' Any error throws away the rows already read and returns Nothing. A query with no
             ' rows still returns an empty list, so callers must tell Nothing apart from an empty
             ' list.
+            cmd.Connection.Close()
             listContactos = Nothing
         End Try
         Return listContactos

@@ -405,10 +405,10 @@ Public Class Corporativa
                 ' fills str_qvFeeValor.
                 listEmpresas.Add(New Corporativa(dr("id_corporativa"), IIf(dr("Empresa").ToString = "", "-", dr("Empresa")), IIf(dr("Razon_Social").ToString = "", "-", dr("Razon_Social")), IIf(dr("TipoRif").ToString = "", "-", dr("TipoRif")),
                                                 IIf(dr("Rif").ToString = "", "0", dr("Rif")), IIf(dr("Nit").ToString = "", "-", dr("Nit")), IIf(dr("Direccion").ToString = "", "0", dr("Direccion")), Nothing, Nothing, Nothing,
-                                                Nothing, Nothing, Nothing, Nothing, IIf(dr("id_region").ToString = "", "-", dr("id_region")), Nothing, Nothing, Nothing, Nothing, False, Nothing, Nothing, Nothing, Nothing,
-                                                IIf(dr("Activo").ToString = "", "-", dr("Activo")), IIf(dr("GastoAdm").ToString = "", "", dr("GastoAdm")), IIf(dr("GastoAdm_Valor").ToString = "", "", dr("GastoAdm_Valor")), IIf(dr("Porcentaje").ToString = "", "", dr("Porcentaje")),
-                                                IIf(dr("Comision_Valor").ToString = "", "", dr("Comision_Valor")), IIf(dr("Valor").ToString = "", "", dr("Valor")), IIf(dr("FeeQV_Valor").ToString = "", "", dr("FeeQV_Valor")), IIf(dr("Id_GastoAdm").ToString = "", "",
-                                                dr("Id_GastoAdm")), IIf(dr("Id_PorcComision").ToString = "", "", dr("Id_PorcComision")), IIf(dr("ID_FeeQv").ToString = "", "", dr("ID_FeeQv"))))
+                                                Nothing, Nothing, Nothing, Nothing, IIf(dr("id_region").ToString = "", 0, dr("id_region")), Nothing, Nothing, Nothing, Nothing, False, Nothing, Nothing, Nothing, Nothing,
+                                                IIf(dr("Activo").ToString = "", False, dr("Activo")), IIf(dr("GastoAdm").ToString = "", "", dr("GastoAdm")), IIf(dr("GastoAdm_Valor").ToString = "", "", dr("GastoAdm_Valor")), IIf(dr("Porcentaje").ToString = "", "", dr("Porcentaje")),
+                                                IIf(dr("Comision_Valor").ToString = "", "", dr("Comision_Valor")), IIf(dr("Valor").ToString = "", "", dr("Valor")), IIf(dr("FeeQV_Valor").ToString = "", "", dr("FeeQV_Valor")), IIf(dr("Id_GastoAdm").ToString = "", 0,
+                                                dr("Id_GastoAdm")), IIf(dr("Id_PorcComision").ToString = "", 0, dr("Id_PorcComision")), IIf(dr("ID_FeeQv").ToString = "", 0, dr("ID_FeeQv"))))
             End While
             dr.Close()
             cmd.Connection.Close()
@@ -417,6 +417,7 @@ Public Class Corporativa
             ' Any error throws away the companies already read and returns Nothing. A query with
             ' no rows still returns an empty list, so callers must check for Nothing before using
             ' the result.
+            cmd.Connection.Close()
             listEmpresas = Nothing
         End Try
         Return listEmpresas

@@ -12,13 +12,13 @@ Public Class Funciones
                                        "class='alert alert-danger alert-dismissible fade in' " &
                                        "style='display: flow-root;' runat='server'>" &
                                        "<a href='#' class='close' data-dismiss='alert' aria-label='close'></a>" &
-                                       "<strong>Error!</strong>" & strMensaje & "</div>")
+                                       "<strong>Error!</strong>" & System.Net.WebUtility.HtmlEncode(strMensaje) & "</div>")
             Case TIPO_ALERTS.EXITO
                 sbAlert.Append("<div id='dvAlertID' " &
                                     "class='alert alert-success alert-dismissible fade in' " &
                                     "style='display: flow-root;' runat='server'>" &
                                     "<a href='#' class='close' data-dismiss='alert' aria-label='close'></a>" &
-                                    "<strong>Éxito!</strong>" & strMensaje & "</div>")
+                                    "<strong>Éxito!</strong>" & System.Net.WebUtility.HtmlEncode(strMensaje) & "</div>")
         End Select
         Return sbAlert.ToString
     End Function

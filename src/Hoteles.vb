@@ -404,6 +404,7 @@ Public Class Hoteles
         Catch ex As Exception
             ' Failure is reported only as Nothing. The exception itself is discarded, and rows
             ' already read are dropped with the list.
+            cmd.Connection.Close()
             listHoteles = Nothing
             Return listHoteles
         End Try
@@ -516,6 +517,7 @@ Public Class Hoteles
             cmd.Connection.Close()
 
         Catch ex As Exception
+            cmd.Connection.Close()
             listHoteles = Nothing
             Return listHoteles
         End Try

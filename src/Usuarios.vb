@@ -402,7 +402,7 @@ Public Class Usuarios
                                            Nothing,
                                            Nothing,
                                            Nothing,
-                                           IIf(dr("Activo").ToString = "", "-", dr("Activo")),
+                                           IIf(dr("Activo").ToString = "", False, dr("Activo")),
                                            IIf(dr("Denominacion").ToString = "", "-", dr("Denominacion")),
                                            IIf(dr("id_Rol").ToString = "", "0", dr("id_Rol")),
                                            Nothing,
@@ -418,6 +418,7 @@ Public Class Usuarios
                 .Connection.Close()
             End With
         Catch ex As Exception
+            cmd.Connection.Close()
             Return Nothing
         End Try
         Return lista

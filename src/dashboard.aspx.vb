@@ -116,8 +116,7 @@ Public Class dashboard
 
             ' Detectar el tipo si es un vuelo o hospedaje segun el sql
             Select Case i_tipoServicio
-                ' Variables live outside the loop and there is no Case Else, so any other type
-                ' reuses the previous row's icon, text and date.
+                ' Variables live outside the loop; any other type shows no icon, text or date.
                 Case 1
                     s_iconClass = "icon soap-icon-plane-right takeoff-effect yellow-color circle"
                     s_textoTrayecto = dt_solctd.Rows(i_count).Item(52).ToString.ToUpper & " a " & dt_solctd.Rows(i_count).Item(53).ToString.ToUpper
@@ -155,6 +154,11 @@ Public Class dashboard
                     i_hosp_anio = d_signInDate.Date.Year
 
                     s_dateSignIn = s_dia & ", " & s_signInMes.Substring(0, 3) & " " & i_hosp_dia & ", " & i_hosp_anio
+                Case Else
+                    s_iconClass = Nothing
+                    s_textoTrayecto = Nothing
+                    s_tipoBusqueda = Nothing
+                    s_dateSignIn = Nothing
             End Select
 
             If dt_solctd.Rows(i_count).Item(6) Is DBNull.Value Then

@@ -98,8 +98,12 @@ Partial Public Class reg_solicitud1
                 lstContactoCorpID.Items.Insert(0, "Error al cargar los solicitantes…")
             End If
         Else
-            ' With no company chosen, "-" is inserted as the first contact entry.
+            ' With no company chosen, "-" is the only contact entry and the contact's fields are empty.
+            lstContactoCorpID.Items.Clear()
             lstContactoCorpID.Items.Insert(0, "-")
+            inpContCargoID.Value = ""
+            inpContCorreoID.Value = ""
+            inpContTelefID.Value = ""
         End If
     End Sub
 

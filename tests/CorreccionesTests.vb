@@ -8,6 +8,13 @@ Public Class CorreccionesTests
     End Sub
 
     <Fact>
+    Public Sub Detalle_sin_id_muestra_el_error_de_la_carga_y_el_del_boton()
+        Dim pagina = Sitio.Entrar().Abrir("Servicios/Boleteria/solct_detalle.aspx")
+        Assert.Contains("<strong>Error!</strong>Error al cargar la solicitud.", pagina.Texto)
+        Assert.Contains("<strong>Error!</strong>Error en el id de la solicitud.", pagina.PostBack("btnEditStatusID").Texto)
+    End Sub
+
+    <Fact>
     Public Sub Corporativa_sin_contactos_avisa_en_la_lista_de_contactos()
         Dim pagina = New Sitio().Abrir("reg_solicitud1.aspx").PostBack("lstCorpID", "lstCorpID", "2")
         Assert.Equal({"Error al cargar los solicitantes…"}, pagina.Opciones("lstContactoCorpID"))
@@ -25,7 +32,7 @@ Public Class CorreccionesTests
         Dim pagina = New Sitio().Abrir("reg_solicitud1.aspx").PostBack("lstCorpID", "lstCorpID", "1")
         pagina.PostBack("lstContactoCorpID", "lstCorpID", "1", "lstContactoCorpID", "2")
         Assert.Equal("Asistente Administrativa", pagina.Valor("inpContCargoID"))
-        Assert.Equal("msalas@petroandina.example", pagina.Valor("inpContCorreoID"))
+        Assert.Equal("emarquez@petroandina.example", pagina.Valor("inpContCorreoID"))
         Assert.Equal("0212-5550102", pagina.Valor("inpContTelefID"))
     End Sub
 

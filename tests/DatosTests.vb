@@ -25,7 +25,11 @@ Public Class DatosTests
     Public Sub listarHotelxCiudad_da_los_hoteles_de_una_ciudad_o_Nothing_si_falla()
         Dim caracas = New Hoteles().listarHotelxCiudad(True, False, False, "Caracas")
         Assert.Equal({"Hotel Ávila", "Hotel Tamanaco"}, caracas.Select(Function(h) h.str_nombre))
-        Assert.Null(New Hoteles().listarHotelxCiudad(True, False, False, New String("x"c, 101)))
+        ' Each failed call gives its connection back: six kept ones would use up the tests' pool of five (App.config).
+        For i As Integer = 1 To 6
+            Assert.Null(New Hoteles().listarHotelxCiudad(True, False, False, New String("x"c, 101)))
+        Next
+        Assert.NotEmpty(New Hoteles().listarHotelxCiudad(True, False, False, "Caracas"))
     End Sub
 
 #End Region
@@ -72,6 +76,10 @@ Public Class DatosTests
         Assert.Equal("Analista de Viajes", usuario.str_cargo)
         Assert.Equal("aperez@petroandina.example", usuario.str_correo1)
         Assert.Empty(New Usuarios().listarUsuarios(12345678, "otra"))
+        For i As Integer = 1 To 6
+            Assert.Null(New Usuarios().listarUsuarios(12345678, New String("x"c, 101)))
+        Next
+        Assert.NotEmpty(New Usuarios().listarUsuarios(12345678, "clave123"))
     End Sub
 
 #End Region
@@ -91,7 +99,7 @@ Public Class DatosTests
     <Fact>
     Public Sub listarContacto_Corporativa_da_los_contactos_de_la_empresa()
         Dim contactos = New ContactoxCorp().listarContacto_Corporativa(2, 1)
-        Assert.Equal({"Carlos Rivas", "Marta Salas"}, contactos.Select(Function(c) c.str_contacto))
+        Assert.Equal({"Carlos Rivas", "Elena Márquez"}, contactos.Select(Function(c) c.str_contacto))
         Assert.Equal(2, contactos(1).idContacto)
         Assert.Equal("-", contactos(0).str_email_2)
         Assert.Equal("0", contactos(0).str_celular)

@@ -9,7 +9,8 @@ Public Class FuncionesTests
         Assert.Contains("alert-danger", falla)
         Assert.Contains("<strong>Error!</strong>" & _alertLogin_ErrorA, falla)
         Assert.Contains("alert-success", exito)
-        Assert.Contains("<strong>Éxito!</strong>" & _alertLogReg_Exito, exito)
+        Assert.Contains("<strong>Éxito!</strong>El registro fue exitoso. Por favor inicie sesi&#243;n con los datos registrados.", exito)
+        Assert.Contains("<strong>Error!</strong>&lt;b&gt;Clave&lt;/b&gt;</div>", funciones.Alerts(TIPO_ALERTS.FALLA, "<b>Clave</b>"))
         Assert.Equal("", funciones.Alerts(TIPO_ALERTS.WARNING, "x"))
     End Sub
 

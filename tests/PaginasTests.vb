@@ -32,7 +32,7 @@ Public Class PaginasTests
         Assert.Contains("Caracas - Simón Bolívar (CCS)", pagina.Opciones("lstCiudadOrigenID"))
 
         pagina.PostBack("lstCorpID", "lstCorpID", "1")
-        Assert.Equal({"Carlos Rivas", "Marta Salas"}, pagina.Opciones("lstContactoCorpID"))
+        Assert.Equal({"Carlos Rivas", "Elena Márquez"}, pagina.Opciones("lstContactoCorpID"))
         Assert.Equal("Gerente de Compras", pagina.Valor("inpContCargoID"))
         Assert.Equal("crivas@petroandina.example", pagina.Valor("inpContCorreoID"))
         Assert.Contains("<td>Pérez</td>", pagina.Texto)
@@ -59,6 +59,7 @@ Public Class PaginasTests
         Dim antes As String() = Correos.Archivos()
         pagina = Sitio.Entrar().Abrir("Servicios/Boleteria/solct_detalle.aspx?id=2").PostBack("btnEditStatusID")
         Assert.Contains("<dd id=""lblEstatusID"">Procesada</dd>", pagina.Texto)
+        Assert.Contains("TKT-445566-2", pagina.Texto)
 
         ' J5: the notice reaches the mail server, with the user's e-mail in copy.
         Dim correo As String = Correos.Nuevos(antes).Single()

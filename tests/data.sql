@@ -3,12 +3,12 @@
 DELETE FROM Corporativa; DELETE FROM Contacto_Corporativa; DELETE FROM Clientes; DELETE FROM UsuariosB2B;
 DELETE FROM Hoteles; DELETE FROM Cotizacion; DELETE FROM Solicitud; DELETE FROM Solicitud_Pasajero;
 
-INSERT INTO Corporativa (id_corporativa, Empresa, Razon_Social, TipoRif, Rif, Nit, Direccion, GastoAdm, Porcentaje, Logo) VALUES
-  (1, 'Petroandina', 'Petroandina C.A.', 'J', '301234567', NULL, 'Av. Principal, Caracas', 10.5, 3, '/img/petroandina.png'),
-  (2, 'Sin Contactos', 'Sin Contactos S.A.', 'J', '309999999', NULL, NULL, NULL, NULL, NULL);
+INSERT INTO Corporativa (id_corporativa, Empresa, Razon_Social, TipoRif, Rif, Nit, Direccion, id_region, Activo, GastoAdm, Porcentaje, Logo) VALUES
+  (1, 'Petroandina', 'Petroandina C.A.', 'J', '301234567', NULL, 'Av. Principal, Caracas', 1, 1, 10.5, 3, '/img/petroandina.png'),
+  (2, 'Sin Contactos', 'Sin Contactos S.A.', 'J', '309999999', NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 INSERT INTO Contacto_Corporativa (id_corporativa, id_contacto, Cedula, CONTACTO, Cargo, Email_1, Telefono_1) VALUES
   (1, 1, '11111111', 'Carlos Rivas', 'Gerente de Compras', 'crivas@petroandina.example', '0212-5550101'),
-  (1, 2, '22222222', 'Marta Salas', 'Asistente Administrativa', 'msalas@petroandina.example', '0212-5550102');
+  (1, 2, '22222222', 'Elena Márquez', 'Asistente Administrativa', 'emarquez@petroandina.example', '0212-5550102');
 INSERT INTO Clientes (Id_Cliente, id_corporativa, Cedula, Nombres, Apellidos, Cargo, Email_1, CodigoEmpleado, CodigoDpto, CentroDeCostos, Activo) VALUES
   (1, 1, 12345678, 'Ana', 'Pérez', 'Analista de Viajes', 'aperez@petroandina.example', 'E-001', 'ADM', 'CC-10', 1),
   (2, 1, 23456789, 'Luis', 'Pardo', 'Ingeniero de Campo', 'lpardo@petroandina.example', 'E-002', 'OPS', 'CC-20', 1),
@@ -26,5 +26,5 @@ INSERT INTO Solicitud (id_solicitud, id_servicio, num_tkt, id_corporativa, id_co
    'Avior', 'Económica', 'Auditoría de planta', 'CCS', 'MAR');
 INSERT INTO Solicitud (id_solicitud, id_servicio, num_tkt, id_corporativa, id_contacto, fecha_solicitud, check_in, check_out, nacional,
                        id_estatus, hotel) VALUES
-  (2, 11, 0, 1, 2, '2026-11-05 10:00:00', '2026-12-01 15:00:00', '2026-12-03 12:00:00', 1, 2, 'Hotel Ávila - Caracas');
+  (2, 11, 445566, 1, 2, '2026-11-05 10:00:00', '2026-12-01 15:00:00', '2026-12-03 12:00:00', 1, 2, 'Hotel Ávila - Caracas');
 INSERT INTO Solicitud_Pasajero (id_solicitud, Id_Cliente) VALUES (1, 1), (1, 2), (2, 2);

@@ -180,6 +180,7 @@ Public Class solct_detalle
 
                         '''''''''''''''''''''''''''''''''
                         ''ARREGLANY NUMERO DE TICKETS.
+                        strNumTKT = "TKT-" & CType(intNumTkt, String) & "-" & CType(intIdSolicitud, String)
                         If strSolictnt = "Carlos Rivas" Then
                             strNumTKT = "TKT-111111-" & CType(intIdSolicitud, String)
                         End If
@@ -201,7 +202,7 @@ Public Class solct_detalle
                 End If
             End If
         Catch ex As Exception
-
+            FillAlerts(1, "Error al cargar la solicitud.", 4)
         End Try
     End Sub
 
@@ -247,7 +248,7 @@ Public Class solct_detalle
         Dim objIdUser1 As New Object
         objIdUser1 = 0
 
-        If Me.Request.QueryString("id").ToString() = Nothing Then
+        If Me.Request.QueryString("id") = Nothing Then
             FillAlerts(1, "Error en el id de la solicitud.", 4)
         Else
             intIdSolicitud = Request.QueryString("id")
