@@ -10,7 +10,7 @@ Public Class dashboard
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Session values are late-bound; a missing key compares as False, so a session without the
         ' flag is sent to login.
-        If Session.Item("_ses_userBitLogin") = True Then
+        If Session.Item(_ses_userBitLogin) = True Then
             ' Postbacks rebuild nothing, and the Literal added below is not recreated, so the
             ' request list appears only on the first request.
             If IsPostBack Then
@@ -117,7 +117,7 @@ Public Class dashboard
             ' Detectar el tipo si es un vuelo o hospedaje segun el sql
             Select Case i_tipoServicio
                 ' Variables live outside the loop; any other type shows no icon, text or date.
-                Case 1
+                Case QVSERVICIO.TKT_DOL
                     s_iconClass = "icon soap-icon-plane-right takeoff-effect yellow-color circle"
                     s_textoTrayecto = dt_solctd.Rows(i_count).Item(52).ToString.ToUpper & " a " & dt_solctd.Rows(i_count).Item(53).ToString.ToUpper
                     ' A DBNull flight date throws here, unlike the request date checked below.
@@ -132,7 +132,7 @@ Public Class dashboard
 
                     s_dateSignIn = s_fecha & ", " & s_mes.Substring(0, 3) & " " & i_signIn_dia & ", " & i_signIn_anio
 
-                Case 2
+                Case QVSERVICIO.TKT_BS
                     s_iconClass = "icon soap-icon-plane-right takeoff-effect yellow-color circle"
                     s_textoTrayecto = dt_solctd.Rows(i_count).Item(52).ToString.ToUpper & " a " & dt_solctd.Rows(i_count).Item(53).ToString.ToUpper
                     d_fechaBusqueda = dt_solctd.Rows(i_count).Item(11)
@@ -143,7 +143,7 @@ Public Class dashboard
                     i_signIn_anio = d_fechaBusqueda.Date.Year
 
                     s_dateSignIn = s_fecha & ", " & s_mes.Substring(0, 3) & " " & i_signIn_dia & ", " & i_signIn_anio
-                Case 11
+                Case QVSERVICIO.HOTEL_CORP
                     s_iconClass = "icon soap-icon-hotel blue-color circle"
                     s_textoTrayecto = dt_solctd.Rows(i_count).Item(54).ToString
                     d_signInDate = dt_solctd.Rows(i_count).Item(32)

@@ -19,7 +19,7 @@ Partial Public Class reg_solicitud1
 
     Sub CargaVariables()
         chkNcnalID.Checked = True
-        ListarAeropuertos(1)
+        ListarAeropuertos(TIPO_SOLICITUD.Nacional)
         ListarCorporativa()
 
     End Sub
@@ -27,7 +27,7 @@ Partial Public Class reg_solicitud1
     Sub ListarCorporativa()
         Dim vCorporativa As New Corporativa(0, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, 0, Nothing, Nothing, Nothing, Nothing, False, Nothing, Nothing, Nothing, Nothing, False, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, 0, 0, 0)
         Dim objLstcorp As List(Of Corporativa)
-        Dim intAccionCorp As Integer = 1
+        Dim intAccionCorp As Integer = DB_Corp_Accion.ListCorp
         Dim id_corporativa As Integer = 0
         objLstcorp = vCorporativa.listarCorporativa(intAccionCorp, id_corporativa)
         ' Validamos respuesta para saber si hay clientes registrados 
@@ -60,7 +60,7 @@ Partial Public Class reg_solicitud1
         If (lstCorpID.SelectedIndex > 0) Then
             id_corporativa = CInt(lstCorpID.SelectedValue.ToString())
 
-            objLstContxCorp = vContxCorp.listarContacto_Corporativa(2, id_corporativa)
+            objLstContxCorp = vContxCorp.listarContacto_Corporativa(DB_Corp_Accion.ContxCorp, id_corporativa)
             ' Validamos respuesta para saber si hay contactos registrados 
             If objLstContxCorp.Count > 0 Then
                 ' Cases 1 and 2 rebind the contacts and fill the fields from the selected contact.
@@ -109,7 +109,7 @@ Partial Public Class reg_solicitud1
 
     Sub ListarAeropuertos(Optional ByVal intTipo As Integer = 0)
         Dim dtListaAero As Data.DataTable = Nothing
-        ' The checkbox handlers pass 1 for national airports and 2 for international ones.
+        ' The checkbox handlers pass TIPO_SOLICITUD.Nacional or TIPO_SOLICITUD.Internacional.
         dtListaAero = objRequest.ListarAeropuertos(intTipo)
 
         If Not dtListaAero Is Nothing Then
@@ -171,7 +171,7 @@ Partial Public Class reg_solicitud1
             chkNcnalID.Enabled = False
             chkIntrnalID.Enabled = True
             chkIntrnalID.Checked = False
-            ListarAeropuertos(1)
+            ListarAeropuertos(TIPO_SOLICITUD.Nacional)
         End If
     End Sub
 
@@ -180,7 +180,7 @@ Partial Public Class reg_solicitud1
             chkIntrnalID.Enabled = False
             chkNcnalID.Enabled = True
             chkNcnalID.Checked = False
-            ListarAeropuertos(2)
+            ListarAeropuertos(TIPO_SOLICITUD.Internacional)
         End If
     End Sub
 

@@ -7,7 +7,7 @@ Public Class solct_detalle
     Dim objFuntions As New Funciones
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
-        If Session.Item("_ses_userBitLogin") = True Then
+        If Session.Item(_ses_userBitLogin) = True Then
 
             If (IsPostBack) Then
 
@@ -202,7 +202,7 @@ Public Class solct_detalle
                 End If
             End If
         Catch ex As Exception
-            FillAlerts(1, "Error al cargar la solicitud.", 4)
+            FillAlerts(TIPO_ALERTS.FALLA, "Error al cargar la solicitud.", 4)
         End Try
     End Sub
 
@@ -249,19 +249,19 @@ Public Class solct_detalle
         objIdUser1 = 0
 
         If Me.Request.QueryString("id") = Nothing Then
-            FillAlerts(1, "Error en el id de la solicitud.", 4)
+            FillAlerts(TIPO_ALERTS.FALLA, "Error en el id de la solicitud.", 4)
         Else
             intIdSolicitud = Request.QueryString("id")
 
-            objIdUser1 = Session("_ses_userId")
+            objIdUser1 = Session(_ses_userId)
             intResult = objRequest.Actualizar_Solicitud(intIdSolicitud, 3, objIdUser1, 0)
 
             If intResult >= 0 Then
-                FillAlerts(4, "Cambio exitoso.", 4)
+                FillAlerts(TIPO_ALERTS.EXITO, "Cambio exitoso.", 4)
                 EnviarCorreo(CType(intIdSolicitud, String))
                 Response.Redirect("~/Servicios/Boleteria/solct_detalle.aspx?id=" & CType(intIdSolicitud, String))
             Else
-                FillAlerts(1, "Error en el cambio del estatus. Contacte al administrador del sistema.", 4)
+                FillAlerts(TIPO_ALERTS.FALLA, "Error en el cambio del estatus. Contacte al administrador del sistema.", 4)
             End If
         End If
     End Sub
@@ -277,7 +277,7 @@ Public Class solct_detalle
 
         strDeSMTP = "crivas@agencia.example"
 
-        strCCSMTP = Session.Item("_ses_userEmail1") & ";" & Session.Item("_ses_userEmail2")
+        strCCSMTP = Session.Item(_ses_userEmail1) & ";" & Session.Item(_ses_userEmail2)
         strParaSMTP = "crivas@agencia.example;msalas@agencia.example"
         strAsuntoSMTP = "Sistema de Servicios VTH - Actualización de solicitud"
         strBody_html = "<html><body>Actualización de solicitud - Sistema de Servicios VTH<br/><br/>" & _
