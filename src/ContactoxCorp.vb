@@ -149,7 +149,7 @@ Public Class ContactoxCorp
     ''' below. Both default to 0 and are sent as they are.
     ''' </summary>
     Public Function listarContacto_Corporativa(Optional intAccion As Integer = 0, Optional idEmpresa As Integer = 0) As List(Of ContactoxCorp)
-        Dim dt As New DataTable, listContactos As New List(Of ContactoxCorp), cmd As New SqlCommand("sp_ListCorporativa"), dr As SqlDataReader = Nothing
+        Dim listContactos As New List(Of ContactoxCorp), cmd As New SqlCommand("sp_ListCorporativa"), dr As SqlDataReader = Nothing
 
         Try
 

@@ -379,7 +379,7 @@ Public Class Corporativa
     ''' default to 0 and are sent as they are.
     ''' </summary>
     Public Function listarCorporativa(Optional intAccion As Integer = 0, Optional idEmpresa As Integer = 0) As List(Of Corporativa)
-        Dim dt As New DataTable, listEmpresas As New List(Of Corporativa), cmd As New SqlCommand("sp_ListCorporativa"), dr As SqlDataReader = Nothing
+        Dim listEmpresas As New List(Of Corporativa), cmd As New SqlCommand("sp_ListCorporativa"), dr As SqlDataReader = Nothing
 
         Try
 

@@ -1,5 +1,4 @@
 Imports System.Web.Http
-Imports System.Web.Http.Controllers
 Imports System.Data.SqlClient
 
 ''' <summary>
@@ -231,7 +230,6 @@ Public Class Cotizacion
         Optional ByVal intRegistro As Integer = 0
     ) As Integer
         Dim returnvalue As Integer = 0
-        Dim parametro As New SqlParameter
         Dim dc As New SqlCommand("sp_Htl_RegistroCotizacion")
         Try
             With dc

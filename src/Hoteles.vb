@@ -1,6 +1,5 @@
 Imports System.Data
 Imports System.Data.SqlClient
-Imports System.Net.Http
 Imports System.Web.Http
 
 ''' <summary>
@@ -338,7 +337,6 @@ Public Class Hoteles
     ''' Nothing, so callers must check for Nothing before iterating.
     ''' </summary>
     Public Function listarHoteles(Optional ByVal bitHoteles As Boolean = True, Optional ByVal bitNacional As Boolean = False, Optional ByVal bitInternacional As Boolean = False) As List(Of Hoteles)
-        Dim DT_Datos As New DataTable
         Dim listHoteles As New List(Of Hoteles)
         Dim cmd As SqlCommand
 
@@ -460,7 +458,6 @@ Public Class Hoteles
     ''' </summary>
     Public Function listarHotelxCiudad(Optional ByVal bitHotelxCiudad As Boolean = True, Optional ByVal bitNacional As Boolean = False, Optional ByVal bitInternacional As Boolean = False,
                                        Optional ByVal strCiudad As String = Nothing) As List(Of Hoteles)
-        Dim DT_Datos As New DataTable
         Dim listHoteles As New List(Of Hoteles)
         Dim cmd As SqlCommand
 

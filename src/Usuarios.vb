@@ -319,7 +319,6 @@ Public Class Usuarios
 
         Dim cmd As SqlCommand
         Dim idNew As Integer = 0
-        Dim idOut As New SqlParameter
         cmd = New SqlCommand("sp_RegistrarUserB2B_QVTAG")
 
         Try
@@ -347,8 +346,6 @@ Public Class Usuarios
 
     Public Function Registro_UserActivarB2B(strCedula As String) As Boolean
         Dim cmd As SqlCommand
-        Dim idNew As Integer = 0
-        Dim idOut As New SqlParameter
         cmd = New SqlCommand("sp_ActivarUserB2B_QVTAG")
 
         Try
@@ -374,7 +371,6 @@ Public Class Usuarios
     Public Function listarUsuarios(Optional intCedula As Integer = 0,
                                    Optional strClave As String = Nothing) As List(Of Usuarios)
         Dim cmd As SqlCommand
-        Dim dt As New DataTable
         Dim lista As New List(Of Usuarios)
         Dim dr As SqlDataReader = Nothing
         cmd = New SqlCommand("sp_ListUserB2B")
@@ -426,8 +422,6 @@ Public Class Usuarios
 
     Public Function Recuperar_Clave(ByVal intCedula As Integer) As Boolean
         Dim cmd As SqlCommand
-        Dim accion As New SqlParameter
-        Dim idOut As Integer = 0
         cmd = New SqlCommand("sp_RecuperarClave_B2B")
         Try
             With cmd
