@@ -37,19 +37,9 @@ Public Class dashboard
 #Region "Datos de Usuario logeado"
 
     Sub InfoUser()
-        Dim nombre As String = Nothing
-        Dim apellido As String = Nothing
-        Dim fullName As String = Nothing
-        Dim cargo As String = Nothing
-
-        nombre = Session.Item("_ses_userNombre".ToString)
-        apellido = Session.Item("_ses_userApellido".ToString)
-        fullName = Session.Item("_ses_userFullName".ToString)
-        cargo = Session.Item("_ses_userCargo".ToString)
-
         ' InnerText encodes markup. An absent session value leaves the label empty.
-        lblUserNameID.InnerText = fullName
-        lblUserCargoID.InnerText = cargo
+        lblUserNameID.InnerText = Session.Item(_ses_userFullName)
+        lblUserCargoID.InnerText = Session.Item(_ses_userCargo)
 
     End Sub
 
@@ -74,8 +64,6 @@ Public Class dashboard
 
         Dim sb_html As New StringBuilder
 
-        Dim i_count As Integer = 0
-
         Dim i_idsolicitud As Integer = 0
         Dim s_trayectoNormalizado As String = Nothing
         Dim s_textoTrayecto As String = Nothing
@@ -88,10 +76,8 @@ Public Class dashboard
         Dim s_mes As String = Nothing
         Dim d_signInDate As DateTime = Nothing
 
-        Dim i_signIn As Integer = 0
         Dim s_dia As String = Nothing
         Dim s_signInMes As String = Nothing
-        Dim i_signOut As Integer = 0
         Dim i_signIn_dia As Integer = 0
         Dim i_signIn_anio As Integer = 0
         Dim i_hosp_dia As Integer = 0
@@ -101,17 +87,15 @@ Public Class dashboard
         Dim i_tipoServicio As Integer = 0
 
 
-        ' Rows are read through i_count, which must stay in step with row and rise once per pass.
         For Each row As DataRow In dt_solctd.Rows
 
             'Id Solictud
-            i_idsolicitud = dt_solctd.Rows(i_count).Item(0).ToString
-            ' The string is converted to an integer implicitly; a non-numeric value throws.
-            i_tipoServicio = dt_solctd.Rows(i_count).Item(1).ToString
+            i_idsolicitud = row.Item(0)
+            i_tipoServicio = row.Item(1)
             'Nombre del contrato
-            s_trayectoNormalizado = dt_solctd.Rows(i_count).Item(45).ToString
+            s_trayectoNormalizado = row.Item(45).ToString
             'Estado 
-            s_estado = dt_solctd.Rows(i_count).Item(41).ToString
+            s_estado = row.Item(41).ToString
 
 
             ' Detectar el tipo si es un vuelo o hospedaje segun el sql
@@ -119,9 +103,9 @@ Public Class dashboard
                 ' Variables live outside the loop; any other type shows no icon, text or date.
                 Case QVSERVICIO.TKT_DOL
                     s_iconClass = "icon soap-icon-plane-right takeoff-effect yellow-color circle"
-                    s_textoTrayecto = dt_solctd.Rows(i_count).Item(52).ToString.ToUpper & " a " & dt_solctd.Rows(i_count).Item(53).ToString.ToUpper
+                    s_textoTrayecto = row.Item(52).ToString.ToUpper & " a " & row.Item(53).ToString.ToUpper
                     ' A DBNull flight date throws here, unlike the request date checked below.
-                    d_fechaBusqueda = dt_solctd.Rows(i_count).Item(11)
+                    d_fechaBusqueda = row.Item(11)
                     s_tipoBusqueda = "Fecha de vuelo"
                     ' Day and month names follow the thread culture; the result reads "<weekday>,
                     ' <first three letters of month> <day>, <year>", with the day not padded.
@@ -134,8 +118,8 @@ Public Class dashboard
 
                 Case QVSERVICIO.TKT_BS
                     s_iconClass = "icon soap-icon-plane-right takeoff-effect yellow-color circle"
-                    s_textoTrayecto = dt_solctd.Rows(i_count).Item(52).ToString.ToUpper & " a " & dt_solctd.Rows(i_count).Item(53).ToString.ToUpper
-                    d_fechaBusqueda = dt_solctd.Rows(i_count).Item(11)
+                    s_textoTrayecto = row.Item(52).ToString.ToUpper & " a " & row.Item(53).ToString.ToUpper
+                    d_fechaBusqueda = row.Item(11)
                     s_tipoBusqueda = "Fecha de vuelo"
                     s_fecha = Format(d_fechaBusqueda.Date, "dddd")
                     s_mes = Format(d_fechaBusqueda.Date, "MMMM")
@@ -145,8 +129,8 @@ Public Class dashboard
                     s_dateSignIn = s_fecha & ", " & s_mes.Substring(0, 3) & " " & i_signIn_dia & ", " & i_signIn_anio
                 Case QVSERVICIO.HOTEL_CORP
                     s_iconClass = "icon soap-icon-hotel blue-color circle"
-                    s_textoTrayecto = dt_solctd.Rows(i_count).Item(54).ToString
-                    d_signInDate = dt_solctd.Rows(i_count).Item(32)
+                    s_textoTrayecto = row.Item(54).ToString
+                    d_signInDate = row.Item(32)
                     s_tipoBusqueda = "Fecha Hospedaje"
                     s_dia = Format(d_signInDate.Date, "dddd")
                     s_signInMes = Format(d_signInDate.Date, "MMMM")
@@ -161,18 +145,17 @@ Public Class dashboard
                     s_dateSignIn = Nothing
             End Select
 
-            If dt_solctd.Rows(i_count).Item(6) Is DBNull.Value Then
+            If row.Item(6) Is DBNull.Value Then
                 ' Nothing becomes DateTime.MinValue, so a missing request date shows January, day
                 ' 1.
                 d_fec_solicitud = Nothing
             Else
-                d_fec_solicitud = dt_solctd.Rows(i_count).Item(6)
+                d_fec_solicitud = row.Item(6)
             End If
 
             ' Text fields are HTML-encoded. The icon class comes only from the literals above, and
             ' the numbers need no encoding.
             sb_html.Append("<div class='booking-info clearfix'><div class='date'><label class='month'>" & Server.HtmlEncode(Format(d_fec_solicitud.Date, "MMMM")) & "</label><label class='date'>" & d_fec_solicitud.Date.Day & "</label><label class='day'>" & Server.HtmlEncode(Format(d_fec_solicitud.Date, "dddd")) & "</label></div><h4 class='box-title'><i class='" & s_iconClass & "'></i>" & Server.HtmlEncode(s_textoTrayecto) & "<small>" & Server.HtmlEncode(s_trayectoNormalizado) & "</small></h4><dl class='info'><dt>Solicitud ID</dt><dd>" & i_idsolicitud & "</dd><dt>" & Server.HtmlEncode(s_tipoBusqueda) & "</dt><dd>" & Server.HtmlEncode(s_dateSignIn) & "</dd></dl><button class='btn-mini status'>" & Server.HtmlEncode(s_estado) & "</button></div>")
-            i_count = i_count + 1
         Next
 
         ' All rows go out in one Literal as raw markup, so the encoding above is what keeps row

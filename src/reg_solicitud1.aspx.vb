@@ -25,7 +25,7 @@ Partial Public Class reg_solicitud1
     End Sub
 
     Sub ListarCorporativa()
-        Dim vCorporativa As New Corporativa(0, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, 0, Nothing, Nothing, Nothing, Nothing, False, Nothing, Nothing, Nothing, Nothing, False, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, 0, 0, 0)
+        Dim vCorporativa As New Corporativa
         Dim objLstcorp As List(Of Corporativa)
         Dim intAccionCorp As Integer = DB_Corp_Accion.ListCorp
         Dim id_corporativa As Integer = 0
@@ -49,16 +49,13 @@ Partial Public Class reg_solicitud1
     End Sub
 
     Sub ListarContacto_Corporativa(Optional ByVal intAccion As Integer = 0)
-        Dim vContxCorp As New ContactoxCorp(0, 0, 0, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+        Dim vContxCorp As New ContactoxCorp
         Dim objLstContxCorp As List(Of ContactoxCorp)
         Dim id_corporativa As Integer = 0
-        Dim strIndex As String = Nothing
-        Dim pstrTelefc As String = Nothing
-        Dim pstrEmail As String = Nothing
-        Dim ptitleContEmpr As String = Nothing
+        Dim intIndex As Integer = 0
 
         If (lstCorpID.SelectedIndex > 0) Then
-            id_corporativa = CInt(lstCorpID.SelectedValue.ToString())
+            id_corporativa = CInt(lstCorpID.SelectedValue)
 
             objLstContxCorp = vContxCorp.listarContacto_Corporativa(DB_Corp_Accion.ContxCorp, id_corporativa)
             ' Validamos respuesta para saber si hay contactos registrados 
@@ -74,24 +71,24 @@ Partial Public Class reg_solicitud1
                         lstContactoCorpID.DataBind()
                         ' No placeholder is added to the contact list, so its SelectedIndex is
                         ' also the position in objLstContxCorp.
-                        strIndex = lstContactoCorpID.SelectedIndex.ToString
-                        inpContCargoID.Value = objLstContxCorp.Item(CInt(strIndex)).str_cargo.ToString
-                        inpContCorreoID.Value = objLstContxCorp.Item(CInt(strIndex)).str_email_1.ToString
-                        inpContTelefID.Value = objLstContxCorp.Item(CInt(strIndex)).str_telefono_1.ToString
+                        intIndex = lstContactoCorpID.SelectedIndex
+                        inpContCargoID.Value = objLstContxCorp.Item(intIndex).str_cargo
+                        inpContCorreoID.Value = objLstContxCorp.Item(intIndex).str_email_1
+                        inpContTelefID.Value = objLstContxCorp.Item(intIndex).str_telefono_1
                     Case 2
                         lstContactoCorpID.DataSource = objLstContxCorp
                         lstContactoCorpID.DataValueField = "idContacto"
                         lstContactoCorpID.DataTextField = "str_contacto"
                         lstContactoCorpID.DataBind()
-                        strIndex = lstContactoCorpID.SelectedIndex.ToString
-                        inpContCargoID.Value = objLstContxCorp.Item(CInt(strIndex)).str_cargo.ToString
-                        inpContCorreoID.Value = objLstContxCorp.Item(CInt(strIndex)).str_email_1.ToString
-                        inpContTelefID.Value = objLstContxCorp.Item(CInt(strIndex)).str_telefono_1.ToString
+                        intIndex = lstContactoCorpID.SelectedIndex
+                        inpContCargoID.Value = objLstContxCorp.Item(intIndex).str_cargo
+                        inpContCorreoID.Value = objLstContxCorp.Item(intIndex).str_email_1
+                        inpContTelefID.Value = objLstContxCorp.Item(intIndex).str_telefono_1
                     Case 3
-                        strIndex = lstContactoCorpID.SelectedIndex.ToString
-                        inpContCargoID.Value = objLstContxCorp.Item(CInt(strIndex)).str_cargo.ToString
-                        inpContCorreoID.Value = objLstContxCorp.Item(CInt(strIndex)).str_email_1.ToString
-                        inpContTelefID.Value = objLstContxCorp.Item(CInt(strIndex)).str_telefono_1.ToString
+                        intIndex = lstContactoCorpID.SelectedIndex
+                        inpContCargoID.Value = objLstContxCorp.Item(intIndex).str_cargo
+                        inpContCorreoID.Value = objLstContxCorp.Item(intIndex).str_email_1
+                        inpContTelefID.Value = objLstContxCorp.Item(intIndex).str_telefono_1
                 End Select
             Else
                 lstContactoCorpID.Items.Clear()
@@ -185,16 +182,16 @@ Partial Public Class reg_solicitud1
     End Sub
 
     Sub Llenar_Pax()
-        Dim vClientes As New Clientes(0, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, 0, Nothing, Nothing, Nothing, Nothing, 0, 0, 0, Nothing, Nothing, Nothing, Nothing, Nothing, False, Nothing, Nothing, 0, Nothing, False, Nothing, Nothing, Nothing, Nothing, Nothing, False, False, 0, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, 0, 0, False, False)
+        Dim vClientes As New Clientes
         Dim objLstClientes As List(Of Clientes)
 
         Dim id_corporativa As Integer
 
         If lstCorpID.SelectedIndex > 0 Then
-            id_corporativa = CInt(lstCorpID.SelectedValue.ToString())
+            id_corporativa = CInt(lstCorpID.SelectedValue)
             objLstClientes = vClientes.listarClientes(id_corporativa, 0, False)
 
-            Me.grvPaxCorpID.DataSource = vClientes.listarClientes(id_corporativa, 0, False)
+            Me.grvPaxCorpID.DataSource = objLstClientes
             Me.grvPaxCorpID.DataBind()
             ' The header row only exists after DataBind; setting TableSection there makes the grid
             ' render its header inside a thead element.

@@ -92,8 +92,6 @@ Public Class solct_detalle
     Public Sub Cargar_DetalleSolicitud()
         Dim intIdSolicitud As Integer = 0
         Dim intNumTkt As Integer = 0
-        Dim strFecEnvioAux As String = Nothing
-        Dim strFecSalidaAux As String = Nothing
         Dim strTipoSolct As String = Nothing
         Dim strFecEnvio As String = Nothing
         Dim strFecSalida As String = Nothing
@@ -119,8 +117,6 @@ Public Class solct_detalle
                 If dt IsNot Nothing Then
                     If dt.Rows.Count > 0 Then
                         intNumTkt = CInt(dt.Rows(0).Item(2).ToString)
-                        strFecEnvioAux = dt.Rows(0).Item(49).ToString
-                        strFecSalidaAux = dt.Rows(0).Item(50).ToString
                         strTipoSolct = dt.Rows(0).Item(48).ToString
                         strFecEnvio = dt.Rows(0).Item(6).ToString
                         strFecSalida = dt.Rows(0).Item(11).ToString
@@ -180,15 +176,15 @@ Public Class solct_detalle
 
                         '''''''''''''''''''''''''''''''''
                         ''ARREGLANY NUMERO DE TICKETS.
-                        strNumTKT = "TKT-" & CType(intNumTkt, String) & "-" & CType(intIdSolicitud, String)
+                        strNumTKT = "TKT-" & intNumTkt & "-" & intIdSolicitud
                         If strSolictnt = "Carlos Rivas" Then
-                            strNumTKT = "TKT-111111-" & CType(intIdSolicitud, String)
+                            strNumTKT = "TKT-111111-" & intIdSolicitud
                         End If
                         If strSolictnt = "Luis Pardo" Then
-                            strNumTKT = "TKT-222222-" & CType(intIdSolicitud, String)
+                            strNumTKT = "TKT-222222-" & intIdSolicitud
                         End If
                         If strSolictnt = "Marta Salas" Then
-                            strNumTKT = "TKT-333333-" & CType(intIdSolicitud, String)
+                            strNumTKT = "TKT-333333-" & intIdSolicitud
                         End If
 
 
@@ -208,7 +204,6 @@ Public Class solct_detalle
 
     Public Sub Listar_PaxxSolicitud(ByVal str_IdSolicitud As String)
         Dim dt As DataTable = Nothing
-        Dim intNumTkt As Integer = 0
         Dim strNombyApell As String = Nothing
         Dim strCorreo As String = Nothing
         Dim strCargo As String = Nothing
@@ -220,15 +215,13 @@ Public Class solct_detalle
         If dt.Rows.Count > 0 Then
 
             Dim sbPax As New Text.StringBuilder
-            Dim intFila As Integer = 0
             For Each dr As DataRow In dt.Rows
-                strNombyApell = dt.Rows(intFila).Item(4).ToString & " " & dt.Rows(intFila).Item(5).ToString
-                strCodEmp = dt.Rows(intFila).Item(9).ToString
-                strCargo = IIf(dt.Rows(intFila).Item(8).ToString = "", "N/A", dt.Rows(intFila).Item(8).ToString)
-                strCorreo = IIf(dt.Rows(intFila).Item(6).ToString = "", "N/A", dt.Rows(intFila).Item(6).ToString)
+                strNombyApell = dr.Item(4).ToString & " " & dr.Item(5).ToString
+                strCodEmp = dr.Item(9).ToString
+                strCargo = IIf(dr.Item(8).ToString = "", "N/A", dr.Item(8).ToString)
+                strCorreo = IIf(dr.Item(6).ToString = "", "N/A", dr.Item(6).ToString)
 
                 sbPax.Append("<div class='icon-box style7 border-bottom'><i class='soap-icon-user yellow-bg'></i><div class='description'><h4 class='box-title'><a href='#'>" & Server.HtmlEncode(strNombyApell) & "</a></h4><div class='second-row'><div class='time'><div class='take-off col-sm-4' style='border-right: 1px solid #f5f5f5;display: inline-table'><div><span class='skin-color'>Correo</span><br>" & Server.HtmlEncode(strCorreo) & "</div></div><div class='take-off col-sm-4' style='border-right: 1px solid #f5f5f5;display: inline-table'><div><span class='skin-color'>Cargo</span><br>" & Server.HtmlEncode(strCargo) & "</div></div><div class='take-off col-sm-4' style='border-right: 1px solid #f5f5f5;display: inline-table'><div><span class='skin-color'>Código Empleado</span><br>" & Server.HtmlEncode(strCodEmp) & "</div></div></div></div></div></div>")
-                intFila = intFila + 1
             Next
 
             Dim ltrPax As New Literal
@@ -245,21 +238,18 @@ Public Class solct_detalle
 
         Dim intResult As Integer = -1
         Dim intIdSolicitud As Integer = 0
-        Dim objIdUser1 As New Object
-        objIdUser1 = 0
 
         If Me.Request.QueryString("id") = Nothing Then
             FillAlerts(TIPO_ALERTS.FALLA, "Error en el id de la solicitud.", 4)
         Else
             intIdSolicitud = Request.QueryString("id")
 
-            objIdUser1 = Session(_ses_userId)
-            intResult = objRequest.Actualizar_Solicitud(intIdSolicitud, 3, objIdUser1, 0)
+            intResult = objRequest.Actualizar_Solicitud(intIdSolicitud, 3, Session(_ses_userId), 0)
 
             If intResult >= 0 Then
                 FillAlerts(TIPO_ALERTS.EXITO, "Cambio exitoso.", 4)
                 EnviarCorreo(CType(intIdSolicitud, String))
-                Response.Redirect("~/Servicios/Boleteria/solct_detalle.aspx?id=" & CType(intIdSolicitud, String))
+                Response.Redirect("~/Servicios/Boleteria/solct_detalle.aspx?id=" & intIdSolicitud)
             Else
                 FillAlerts(TIPO_ALERTS.FALLA, "Error en el cambio del estatus. Contacte al administrador del sistema.", 4)
             End If
@@ -268,7 +258,6 @@ Public Class solct_detalle
 
     Public Sub EnviarCorreo(ByVal idSolicitud As String)
 
-        Dim intResult As Integer = -1
         Dim strBody_html As String = Nothing
         Dim strDeSMTP As String = Nothing
         Dim strParaSMTP As String = Nothing
@@ -285,7 +274,7 @@ Public Class solct_detalle
                        "N° Solicitud: " & idSolicitud & "<br/><br/>" & _
                        "</body></html>"
 
-        intResult = objRequest.EnviarCorreo(strDeSMTP, strCCSMTP, strParaSMTP, strBody_html, strAsuntoSMTP)
+        objRequest.EnviarCorreo(strDeSMTP, strCCSMTP, strParaSMTP, strBody_html, strAsuntoSMTP)
     End Sub
 
     Protected Sub grvItenSegmentoID_RowDeleting(sender As Object, e As GridViewDeleteEventArgs)
