@@ -1,5 +1,3 @@
-Imports System.Web.Http
-
 Module Constantes
 
     Public Enum DB_Accion

@@ -65,24 +65,24 @@ Public Class dashboard
         Dim sb_html As New StringBuilder
 
         Dim i_idsolicitud As Integer = 0
-        Dim s_trayectoNormalizado As String = Nothing
+        Dim s_nombreContrato As String = Nothing
         Dim s_textoTrayecto As String = Nothing
         Dim s_estado As String = Nothing
         Dim d_fec_solicitud As DateTime = Nothing
         Dim d_fechaBusqueda As DateTime = Nothing
         Dim s_iconClass As String = Nothing
         Dim s_tipoBusqueda As String = Nothing
-        Dim s_fecha As String = Nothing
+        Dim s_diaVuelo As String = Nothing
         Dim s_mes As String = Nothing
         Dim d_signInDate As DateTime = Nothing
 
         Dim s_dia As String = Nothing
         Dim s_signInMes As String = Nothing
-        Dim i_signIn_dia As Integer = 0
-        Dim i_signIn_anio As Integer = 0
+        Dim i_vuelo_dia As Integer = 0
+        Dim i_vuelo_anio As Integer = 0
         Dim i_hosp_dia As Integer = 0
         Dim i_hosp_anio As Integer = 0
-        Dim s_dateSignIn As String = Nothing
+        Dim s_fechaBusqueda As String = Nothing
 
         Dim i_tipoServicio As Integer = 0
 
@@ -93,7 +93,7 @@ Public Class dashboard
             i_idsolicitud = row.Item(0)
             i_tipoServicio = row.Item(1)
             'Nombre del contrato
-            s_trayectoNormalizado = row.Item(45).ToString
+            s_nombreContrato = row.Item(45).ToString
             'Estado 
             s_estado = row.Item(41).ToString
 
@@ -109,24 +109,24 @@ Public Class dashboard
                     s_tipoBusqueda = "Fecha de vuelo"
                     ' Day and month names follow the thread culture; the result reads "<weekday>,
                     ' <first three letters of month> <day>, <year>", with the day not padded.
-                    s_fecha = Format(d_fechaBusqueda.Date, "dddd")
+                    s_diaVuelo = Format(d_fechaBusqueda.Date, "dddd")
                     s_mes = Format(d_fechaBusqueda.Date, "MMMM")
-                    i_signIn_dia = d_fechaBusqueda.Date.Day
-                    i_signIn_anio = d_fechaBusqueda.Date.Year
+                    i_vuelo_dia = d_fechaBusqueda.Date.Day
+                    i_vuelo_anio = d_fechaBusqueda.Date.Year
 
-                    s_dateSignIn = s_fecha & ", " & s_mes.Substring(0, 3) & " " & i_signIn_dia & ", " & i_signIn_anio
+                    s_fechaBusqueda = s_diaVuelo & ", " & s_mes.Substring(0, 3) & " " & i_vuelo_dia & ", " & i_vuelo_anio
 
                 Case QVSERVICIO.TKT_BS
                     s_iconClass = "icon soap-icon-plane-right takeoff-effect yellow-color circle"
                     s_textoTrayecto = row.Item(52).ToString.ToUpper & " a " & row.Item(53).ToString.ToUpper
                     d_fechaBusqueda = row.Item(11)
                     s_tipoBusqueda = "Fecha de vuelo"
-                    s_fecha = Format(d_fechaBusqueda.Date, "dddd")
+                    s_diaVuelo = Format(d_fechaBusqueda.Date, "dddd")
                     s_mes = Format(d_fechaBusqueda.Date, "MMMM")
-                    i_signIn_dia = d_fechaBusqueda.Date.Day
-                    i_signIn_anio = d_fechaBusqueda.Date.Year
+                    i_vuelo_dia = d_fechaBusqueda.Date.Day
+                    i_vuelo_anio = d_fechaBusqueda.Date.Year
 
-                    s_dateSignIn = s_fecha & ", " & s_mes.Substring(0, 3) & " " & i_signIn_dia & ", " & i_signIn_anio
+                    s_fechaBusqueda = s_diaVuelo & ", " & s_mes.Substring(0, 3) & " " & i_vuelo_dia & ", " & i_vuelo_anio
                 Case QVSERVICIO.HOTEL_CORP
                     s_iconClass = "icon soap-icon-hotel blue-color circle"
                     s_textoTrayecto = row.Item(54).ToString
@@ -137,12 +137,12 @@ Public Class dashboard
                     i_hosp_dia = d_signInDate.Date.Day
                     i_hosp_anio = d_signInDate.Date.Year
 
-                    s_dateSignIn = s_dia & ", " & s_signInMes.Substring(0, 3) & " " & i_hosp_dia & ", " & i_hosp_anio
+                    s_fechaBusqueda = s_dia & ", " & s_signInMes.Substring(0, 3) & " " & i_hosp_dia & ", " & i_hosp_anio
                 Case Else
                     s_iconClass = Nothing
                     s_textoTrayecto = Nothing
                     s_tipoBusqueda = Nothing
-                    s_dateSignIn = Nothing
+                    s_fechaBusqueda = Nothing
             End Select
 
             If row.Item(6) Is DBNull.Value Then
@@ -155,7 +155,7 @@ Public Class dashboard
 
             ' Text fields are HTML-encoded. The icon class comes only from the literals above, and
             ' the numbers need no encoding.
-            sb_html.Append("<div class='booking-info clearfix'><div class='date'><label class='month'>" & Server.HtmlEncode(Format(d_fec_solicitud.Date, "MMMM")) & "</label><label class='date'>" & d_fec_solicitud.Date.Day & "</label><label class='day'>" & Server.HtmlEncode(Format(d_fec_solicitud.Date, "dddd")) & "</label></div><h4 class='box-title'><i class='" & s_iconClass & "'></i>" & Server.HtmlEncode(s_textoTrayecto) & "<small>" & Server.HtmlEncode(s_trayectoNormalizado) & "</small></h4><dl class='info'><dt>Solicitud ID</dt><dd>" & i_idsolicitud & "</dd><dt>" & Server.HtmlEncode(s_tipoBusqueda) & "</dt><dd>" & Server.HtmlEncode(s_dateSignIn) & "</dd></dl><button class='btn-mini status'>" & Server.HtmlEncode(s_estado) & "</button></div>")
+            sb_html.Append("<div class='booking-info clearfix'><div class='date'><label class='month'>" & Server.HtmlEncode(Format(d_fec_solicitud.Date, "MMMM")) & "</label><label class='date'>" & d_fec_solicitud.Date.Day & "</label><label class='day'>" & Server.HtmlEncode(Format(d_fec_solicitud.Date, "dddd")) & "</label></div><h4 class='box-title'><i class='" & s_iconClass & "'></i>" & Server.HtmlEncode(s_textoTrayecto) & "<small>" & Server.HtmlEncode(s_nombreContrato) & "</small></h4><dl class='info'><dt>Solicitud ID</dt><dd>" & i_idsolicitud & "</dd><dt>" & Server.HtmlEncode(s_tipoBusqueda) & "</dt><dd>" & Server.HtmlEncode(s_fechaBusqueda) & "</dd></dl><button class='btn-mini status'>" & Server.HtmlEncode(s_estado) & "</button></div>")
         Next
 
         ' All rows go out in one Literal as raw markup, so the encoding above is what keeps row

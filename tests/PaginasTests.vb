@@ -61,7 +61,7 @@ Public Class PaginasTests
         Assert.Contains("<dd id=""lblEstatusID"">Procesada</dd>", pagina.Texto)
         Assert.Contains("TKT-445566-2", pagina.Texto)
 
-        ' J5: the notice reaches the mail server, with the user's e-mail in copy.
+        ' The notice reaches the mail server, with the user's e-mail in copy.
         Dim correo As String = Correos.Nuevos(antes).Single()
         Assert.Contains("crivas@agencia.example", correo)
         Assert.Contains("aperez@petroandina.example", correo)

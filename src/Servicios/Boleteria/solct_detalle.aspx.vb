@@ -4,7 +4,7 @@ Public Class solct_detalle
     Inherits System.Web.UI.Page
 
     Dim objRequest As New Request
-    Dim objFuntions As New Funciones
+    Dim objFunciones As New Funciones
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         If Session.Item(_ses_userBitLogin) = True Then
@@ -39,7 +39,7 @@ Public Class solct_detalle
         If intTipoPP = 4 Then
             'Alert por cambiar el Estatus de la Solicitud
             Dim lt As New Literal
-            lt.Text = objFuntions.Alerts(intTipoAlert, strMensaje)
+            lt.Text = objFunciones.Alerts(intTipoAlert, strMensaje)
             plhEditStatusID.Controls.Add(lt)
             plhEditStatusID.Visible = True
         End If
@@ -92,7 +92,7 @@ Public Class solct_detalle
     Public Sub Cargar_DetalleSolicitud()
         Dim intIdSolicitud As Integer = 0
         Dim intNumTkt As Integer = 0
-        Dim strTipoSolct As String = Nothing
+        Dim strClase As String = Nothing
         Dim strFecEnvio As String = Nothing
         Dim strFecSalida As String = Nothing
         Dim strFecRegreso As String = Nothing
@@ -117,7 +117,7 @@ Public Class solct_detalle
                 If dt IsNot Nothing Then
                     If dt.Rows.Count > 0 Then
                         intNumTkt = CInt(dt.Rows(0).Item(2).ToString)
-                        strTipoSolct = dt.Rows(0).Item(48).ToString
+                        strClase = dt.Rows(0).Item(48).ToString
                         strFecEnvio = dt.Rows(0).Item(6).ToString
                         strFecSalida = dt.Rows(0).Item(11).ToString
                         strFecRegreso = dt.Rows(0).Item(10).ToString
@@ -135,7 +135,7 @@ Public Class solct_detalle
                         '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                         '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                         lblNoSolctdID.InnerText = CType(intIdSolicitud, String)
-                        lblClaseID.InnerText = strTipoSolct
+                        lblClaseID.InnerText = strClase
                         lblFecSolctID.InnerText = strFecEnvio
                         lblLaID.InnerText = strLA
                         lblMotivoID.InnerText = strMotivoViaje
