@@ -116,7 +116,7 @@ Public Class solct_detalle
                 dt = objRequest.Listar_Solicitud_B2B(intIdSolicitud, 0)
                 If dt IsNot Nothing Then
                     If dt.Rows.Count > 0 Then
-                        intNumTkt = CInt(dt.Rows(0).Item(2).ToString)
+                        intNumTkt = CInt(dt.Rows(0).Item(2))
                         strClase = dt.Rows(0).Item(48).ToString
                         strFecEnvio = dt.Rows(0).Item(6).ToString
                         strFecSalida = dt.Rows(0).Item(11).ToString
